@@ -1149,7 +1149,7 @@ Err_Handler:
         Dim vsFlieTime As Date
 
         ' Shows the file's last-write time when the file exists.
-        vsFileName = AddBackslash(txtDir.Text, "\") & fgList(fgList.Row, 0) & ".txt"
+        vsFileName = AddBackslash(txtDir.Text, "\") & fgList(fgList.Row, 0) & ".TXT"
         If FileExists(vsFileName) Then
             vsFlieTime = FileDateTime(vsFileName)
             lblMsg.Text = _T("建檔日期", "") & ":" & vsFlieTime

@@ -157,9 +157,16 @@ Public Module modAP104
         StartDoc(pvFile, 1)
     End Sub
 
-    ''' <summary>Opens the file with the desktop's opener.</summary>
+    ''' <summary>
+    ''' Opens the file with the desktop's opener. Mono's shell execute tries to run the file itself,
+    ''' so on Unix the opener is called by name, with the path's separators made the system's.
+    ''' </summary>
     Public Sub StartDoc(ByVal pvFile As String, ByVal pvWindowStyle As Integer)
-        Process.Start(New ProcessStartInfo(pvFile) With {.UseShellExecute = True})
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Process.Start("xdg-open", """" & pvFile.Replace("\"c, "/"c) & """")
+        Else
+            Process.Start(New ProcessStartInfo(pvFile) With {.UseShellExecute = True})
+        End If
     End Sub
 
     ''' <summary>

@@ -10,10 +10,10 @@ Module Harness
     Public ReadOnly Work As String = Path.GetFullPath(App.Path & "/../WORK")
     Public ReadOnly Files As String = Path.GetFullPath(App.Path & "/../FILES")
 
-    ' The shipped INI, an empty database from the shipped schema with OPDATE set, an empty folder
-    ' of data files.
+    ' The shipped INI, an empty database from the shipped schema with OPDATE set, empty folders
+    ' for the data files and the work files.
     Sub NewDat()
-        For Each vsDir As String In {Dat, Files}
+        For Each vsDir As String In {Dat, Files, Work}
             If Directory.Exists(vsDir) Then Directory.Delete(vsDir, True)
             Directory.CreateDirectory(vsDir)
         Next
