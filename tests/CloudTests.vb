@@ -78,6 +78,8 @@ Public Class CloudTests
                    Assert.True(LoadDDMenu(gWorkDir & "\DDMenu_A01.TXT", False))
                    Assert.Equal("牛肉麵", Value("SELECT ItemName AS v FROM MENUITEM"))
                    Assert.Equal(1, Count("TBLAREA"))
+                   File.WriteAllLines(Work & "/SS1.TXT", {"[TBLAREA]", "NoSuchColumn", """1"""})
+                   Assert.False(LoadDDMenu(Work & "/SS1.TXT", False))
                    Assert.False(Login().ChDir("NOSUCH"))
                    Assert.False(Login().GetFile(gWorkDir, "NOSUCH.TXT", Nothing, ""))
                End Sub)

@@ -45,25 +45,43 @@ Public Class LoadExportTests
                End Sub)
     End Sub
 
-    ' J4: the selected file alone, after asking whether to clear; xxPARAM keeps OPDATE, APINI
-    ' replaces DAT/AP7.INI.
+    ' J4: the selected file alone, after asking whether to clear; kept rows of xxPARAM are updated
+    ' in place and OPDATE keeps its value; APINI replaces DAT/AP7.INI.
     <Fact>
     Sub LoadFileLoadsTheSelectedRow()
-        Txt("xxPARAM", "ParamID,ParamName,ParamValue,Remark", """OPDATE"",""營業日"",""2020-01-01"",""""", """SF_Tax"",""稅"",""5"",""""")
+        Txt("xxPARAM", "ParamID,ParamName,ParamValue,Remark", """OPDATE"",""營業日"",""2020-01-01"",""""", """SF_O'K"",""稅"",""5"",""""")
         Txt("APINI", "[AP7]", "StoreID=B02")
         RunApp(Sub(f)
                    Seed()
+                   goFC.SetParamValue("SF_O'K", "0")
                    f.fgList.Row = 13
-                   Dim seen As List(Of String) = Answer(True)
+                   Dim seen As List(Of String) = Answer(False)
                    f.cmdLoadFile.PerformClick()
                    Assert.Contains("是否要清除現有資料?", seen.Single())
                    Assert.Equal({"OK", "2"}, {f.fgList(13, 1), f.fgList(13, 2)})
                    Assert.Equal("2026-12-15", Value("SELECT ParamValue AS v FROM xxPARAM WHERE ParamID = 'OPDATE'"))
-                   Assert.Equal("5", Value("SELECT ParamValue AS v FROM xxPARAM WHERE ParamID = 'SF_Tax'"))
-                   Assert.Null(Value("SELECT ParamValue AS v FROM xxPARAM WHERE ParamID = 'SF_StoreName'"))
+                   Assert.Equal("5", Value("SELECT ParamValue AS v FROM xxPARAM WHERE ParamID = 'SF_O''K'"))
+                   Assert.Equal("本店", Value("SELECT ParamValue AS v FROM xxPARAM WHERE ParamID = 'SF_StoreName'"))
+                   Assert.Equal(4, Count("xxPARAM"))
                    f.fgList.Row = 14
                    f.cmdLoadFile.PerformClick()
                    Assert.Contains("StoreID=B02", File.ReadAllText(Dat & "/AP7.INI"))
+               End Sub)
+    End Sub
+
+    ' Without a folder every load and export button asks for one; the exports check that it exists.
+    <Fact>
+    Sub ButtonsNeedAFolder()
+        SaveSetting("AP7", "AP104", "txtDir", "")
+        RunApp(Sub(f)
+                   For Each cmd As Button In {f.cmdLoadMenu, f.cmdLoadFile, f.cmdSaveMenu, f.cmdGenDDMenu, f.cmdGenStoreFile, f.cmdEXEC}
+                       f.lblMsg.Text = ""
+                       cmd.PerformClick()
+                       Assert.Equal("請先選擇目錄", f.lblMsg.Text)
+                   Next
+                   f.txtDir.Text = Files & "/none"
+                   f.cmdGenDDMenu.PerformClick()
+                   Assert.Equal("目錄不存在:" & Files & "/none\", f.lblMsg.Text)
                End Sub)
     End Sub
 

@@ -21,7 +21,7 @@ Namespace C1.Win.C1FlexGrid
             Private mRowHeightMin As Integer
 
             Public Property ColumnInfo As String
-            Public Property ExtendLastCol As Boolean
+            Private mExtendLastCol As Boolean
             Public Property FixedCols As Integer
             Public Property GridColorFixed As Color
             Public Property NodeClosedPicture As Image
@@ -50,6 +50,7 @@ Namespace C1.Win.C1FlexGrid
                     Do While Columns.Count > value
                         Columns.RemoveAt(Columns.Count - 1)
                     Loop
+                    FitLastCol()
                 End Set
             End Property
 
@@ -89,8 +90,34 @@ Namespace C1.Win.C1FlexGrid
                 End Get
                 Set(ByVal value As Integer)
                     Columns(col).Width = value
+                    FitLastCol()
                 End Set
             End Property
+
+            ' The last column takes the width that the others leave.
+            Public Property ExtendLastCol As Boolean
+                Get
+                    Return mExtendLastCol
+                End Get
+                Set(ByVal value As Boolean)
+                    mExtendLastCol = value
+                    FitLastCol()
+                End Set
+            End Property
+
+            Private Sub FitLastCol()
+                If Not mExtendLastCol OrElse Columns.Count = 0 Then Exit Sub
+                Dim viUsed As Integer = 0
+                For c As Integer = 0 To Columns.Count - 2
+                    viUsed = viUsed + Columns(c).Width
+                Next
+                Columns(Columns.Count - 1).Width = Math.Max(ClientSize.Width - viUsed - SystemInformation.VerticalScrollBarWidth, 20)
+            End Sub
+
+            Protected Overrides Sub OnResize(ByVal e As EventArgs)
+                MyBase.OnResize(e)
+                FitLastCol()
+            End Sub
 
             Public Property ColAlignment(ByVal col As Integer) As HorizontalAlignment
                 Get
