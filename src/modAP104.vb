@@ -139,7 +139,7 @@ Public Module modAP104
     ''' <summary>A value as written between double quotes, with "" inside read as one ".</summary>
     Public Function UnQuot(ByVal pvText As String) As String
         If Len(pvText) >= 2 AndAlso pvText.StartsWith("""") AndAlso pvText.EndsWith("""") Then
-            Return Replace(Mid(pvText, 2, Len(pvText) - 2), """""", """")
+            Return Mid(pvText, 2, Len(pvText) - 2).Replace("""""", """")
         End If
         Return pvText
     End Function
