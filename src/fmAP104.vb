@@ -239,6 +239,7 @@ Err_Handler:
     End Sub
 
     Private Sub cmdLoadMenu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLoadMenu.Click
+        On Error GoTo Err_Handler
         Dim vsMsg As String
 
         lblMsg.Text = ""
@@ -1038,6 +1039,7 @@ Err_Handler:
     End Sub
 
     Private Sub cmdGenStoreMenu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdGenStoreMenu.Click
+        On Error GoTo Err_Handler
         ' The target is the fixed path C:\BK35\StoreMenu.txt, replaced on every run.
         Dim vsDir As String = "C:\BK35"
         Dim vsFilename As String = vsDir & "\StoreMenu.txt"
@@ -1201,6 +1203,7 @@ Err_Handler:
         Dim ap As FitsFTP
         Dim vsAP7User As String
         Dim vsAP7Pwd As String
+        Dim vbGetOK As Boolean
 
         '授權碼判斷
         If gsAP7CID = "" Then
@@ -1259,7 +1262,8 @@ Err_Handler:
         vsFilename1 = gWorkDir & "\" & vsFile
         ' Downloads to gWorkDir under the same name the upload uses, so a download returns the
         ' file last uploaded for this store.
-        If Not ap.GetFile(gWorkDir, "DDMenu_" & gStoreID & ".TXT", Nothing, "") Then
+        vbGetOK = ap.GetFile(gWorkDir, "DDMenu_" & gStoreID & ".TXT", Nothing, "")
+        If Not vbGetOK Then
             vMsg = _T("雲下載失敗:", "") & vsFile
             WriteLog(vMsg)
         Else
@@ -1271,8 +1275,8 @@ Err_Handler:
 Trm:
         ap.Close()
 
-        ' Loading depends on the local file existing, not on the GetFile result.
-        If Not FileExists(vsFilename1) Then
+        ' Loads only a file that this download fetched, never one left from an earlier run.
+        If Not vbGetOK OrElse Not FileExists(vsFilename1) Then
             vMsg = _T("雲下載檔案錯誤:", "") & vsFilename1
             frmMsg.ShowMsg(vMsg, "", False)
             GoTo Exit_Handler

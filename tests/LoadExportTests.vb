@@ -6,7 +6,8 @@ Public Class LoadExportTests
         SaveSetting("AP7", "AP104", "txtDir", Files)
     End Sub
 
-    ' J3: the nine shared tables are emptied and loaded; the per-store rows are left alone.
+    ' J3: the nine shared tables are emptied and loaded; the per-store rows are left alone. A
+    ' table that fails (here one missing from the database) shows on its row and the rest go on.
     <Fact>
     Sub LoadMenuReplacesTheSharedTables()
         For Each vsName As String In Shared9.Concat({"TBLAREA", "xxPARAM"})
@@ -16,10 +17,11 @@ Public Class LoadExportTests
         File.Delete(Files & "/SHIFT.TXT")
         RunApp(Sub(f)
                    Seed()
+                   goFC.Execute("DROP TABLE MENUNOTE", 0)
                    f.cmdLoadMenu.PerformClick()
                    Assert.Equal({"不處理", "不處理", "載入OK", "載入OK"}, {f.fgList(1, 1), f.fgList(13, 1), f.fgList(3, 1), f.fgList(4, 1)})
                    Assert.Equal("2", f.fgList(4, 2))
-                   Assert.Equal({"異常", "檔案不存在"}, {f.fgList(12, 1), f.fgList(12, 2)})
+                   Assert.Equal({"異常", "轉置失敗", "異常", "檔案不存在"}, {f.fgList(5, 1), f.fgList(5, 2), f.fgList(12, 1), f.fgList(12, 2)})
                    Assert.Equal("a ""b"", c", Value("SELECT ItemName AS v FROM MENUITEM WHERE ItemNo = '003'"))
                    Assert.Equal("", Value("SELECT CtrlFlag AS v FROM MENUITEM WHERE ItemNo = '002'"))
                    Assert.Equal("new", Value("SELECT Remark AS v FROM MENUTYPE"))
