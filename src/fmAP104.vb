@@ -145,15 +145,15 @@ Err_Handler:
         Dim vsDir As String = AddBackslash(txtDir.Text, "\")
         Dim vsFilename As String
         Dim vsTmp As String
-        Dim vsLen1 As String
+        Dim vsTable As String
         Dim rsTmp As FitsRS
 
         With fgList
             ' Row 0 is the header. "V" marks a row whose name.TXT exists in the chosen directory,
             ' and "-" marks one that does not.
             For i = 1 To .Rows - 1
-                vsLen1 = .Item(i, 0)
-                vsFilename = vsDir & vsLen1 & ".TXT"
+                vsTable = .Item(i, 0)
+                vsFilename = vsDir & vsTable & ".TXT"
                 vsTmp = ""
                 If Not FileExists(vsFilename) Then
                     vsTmp = "X"
@@ -161,7 +161,7 @@ Err_Handler:
 
                 If vsTmp = "" Then
                     .Item(i, 1) = "V"
-                    .Item(i, 2) = vsLen1 & ".TXT"
+                    .Item(i, 2) = vsTable & ".TXT"
                 Else
                     .Item(i, 1) = "-"
                     .Item(i, 2) = ""
@@ -184,7 +184,7 @@ Err_Handler:
         End
     End Sub
 
-    Private Sub fmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub fmAP104_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         initForm()
     End Sub
 
@@ -248,7 +248,7 @@ Err_Handler:
         Dim vsDir As String = AddBackslash(txtDir.Text, "\")
         Dim vsFilename As String
         Dim vsTmp As String
-        Dim i As Integer, vsLen1 As String
+        Dim i As Integer, vsTable As String
         Dim n As Integer '載入筆數
 
         If vsDir = "" Then
@@ -276,13 +276,13 @@ Err_Handler:
         vsTmp = ""
         n = 0
         For i = 1 To fgList.Rows - 1
-            vsLen1 = fgList(i, 0)
-            vsFilename = vsDir & vsLen1 & ".TXT"
+            vsTable = fgList(i, 0)
+            vsFilename = vsDir & vsTable & ".TXT"
             vsTmp = ""
             If Not FileExists(vsFilename) Then
                 vsTmp = _T("檔案不存在", "")
             Else
-                Select Case UCase(vsLen1)
+                Select Case UCase(vsTable)
                     ' These five hold per-store settings and are never cleared or loaded here.
                     ' cmdSaveMenu skips the same five, so this button and that one move only the
                     ' shared data.
@@ -291,11 +291,11 @@ Err_Handler:
                     Case Else
                         ' The table is emptied before loading. When LoadText fails the table stays
                         ' empty and the row shows the failure text.
-                        vSQL = "DELETE FROM " & vsLen1
+                        vSQL = "DELETE FROM " & vsTable
                         goFC.Execute(vSQL, vRecAffected)
-                        lblMsg.Text = vsLen1 & _T("資料清除筆數:", "") & vRecAffected
+                        lblMsg.Text = vsTable & _T("資料清除筆數:", "") & vRecAffected
                         DoEvents()
-                        If Not goFC.LoadText(vsFilename, vsLen1, n, vRecAffected, mInputEncoding) Then
+                        If Not goFC.LoadText(vsFilename, vsTable, n, vRecAffected, mInputEncoding) Then
                             vsTmp = _T("轉置失敗", "")
                         End If
                 End Select
@@ -304,7 +304,7 @@ Err_Handler:
             If vsTmp = "" Then
                 fgList(i, 1) = _T("載入", "") & "OK"
                 fgList(i, 2) = n
-                vMsg = vsLen1 & _T("載入", "")
+                vMsg = vsTable & _T("載入", "")
                 lblMsg.Text = vMsg
             Else
                 If vsTmp = _T("不載入本檔案", "") Then
@@ -361,7 +361,7 @@ Err_Handler:
         Dim vsDir As String = AddBackslash(txtDir.Text, "\")
         Dim vsFilename As String
         Dim vsTmp As String
-        Dim vsLen1 As String
+        Dim vsTable As String
         Dim n As Integer '載入筆數
 
         If vsDir = "" Then
@@ -381,8 +381,8 @@ Err_Handler:
             lblMsg.Text = _T("請先選擇載入資料檔", "")
             GoTo Exit_Handler
         End If
-        vsLen1 = fgList(vRow, 0)
-        vsFilename = vsDir & vsLen1 & ".TXT"
+        vsTable = fgList(vRow, 0)
+        vsFilename = vsDir & vsTable & ".TXT"
         vsTmp = ""
         If Not FileExists(vsFilename) Then
             lblMsg.Text = _T("找不到要載入的資料檔", "")
@@ -391,7 +391,7 @@ Err_Handler:
 
         ' APINI is not a table. The file is copied over AP7.INI in the DAT folder beside the
         ' program folder, and nothing is deleted from the database.
-        If vsLen1 = "APINI" Then
+        If vsTable = "APINI" Then
             FileCopy(vsFilename, App.Path & "\..\DAT\AP7.INI")
             fgList(vRow, 1) = "OK"
             lblMsg.Text = _T("本店基本資料載入OK", "")
@@ -399,14 +399,14 @@ Err_Handler:
         End If
 
         '清除資料
-        vMsg = _T("轉入檔案:", "") & vsLen1 & vbCrLf
+        vMsg = _T("轉入檔案:", "") & vsTable & vbCrLf
         vMsg = vMsg & _T("是否要清除現有資料?", "")
         ' Clearing is optional here. When the user declines, the existing rows stay and the file
         ' is loaded into the same table.
         If frmSure.Sure(vMsg, lblTitle.Text, "", "") Then
-            vSQL = "DELETE FROM " & vsLen1
+            vSQL = "DELETE FROM " & vsTable
             goFC.Execute(vSQL, vRecAffected)
-            vMsg = vsLen1 & " Records Deleted: " & vRecAffected
+            vMsg = vsTable & " Records Deleted: " & vRecAffected
             lblMsg.Text = vMsg
         End If
 
@@ -414,25 +414,25 @@ Err_Handler:
         n = 0
         ' xxPARAM goes through LoadxxParam rather than LoadText, so OPDATE and existing record
         ' numbers are handled row by row.
-        If UCase(vsLen1) = "XXPARAM" Then
-            If LoadxxParam(vsFilename, vsLen1, n) Then
+        If UCase(vsTable) = "XXPARAM" Then
+            If LoadxxParam(vsFilename, vsTable, n) Then
                 fgList(vRow, 1) = "OK"
                 fgList(vRow, 2) = n
-                lblMsg.Text = vsLen1 & ".TXT" & _T("資料載入", "") & "OK"
+                lblMsg.Text = vsTable & ".TXT" & _T("資料載入", "") & "OK"
             Else
                 fgList(vRow, 1) = _T("寫入失敗", "")
             End If
             goFC.SetParamValue("SF_MenuChangeFlag", "Y")
         Else
             rc = 0
-            If Not goFC.LoadText(vsFilename, vsLen1, n, vRecAffected, mInputEncoding) Then
+            If Not goFC.LoadText(vsFilename, vsTable, n, vRecAffected, mInputEncoding) Then
                 fgList(vRow, 1) = _T("寫入失敗", "")
             Else
                 fgList(vRow, 1) = "OK"
                 fgList(vRow, 2) = n
-                lblMsg.Text = vsLen1 & ".TXT" & _T("資料載入", "") & "OK"
+                lblMsg.Text = vsTable & ".TXT" & _T("資料載入", "") & "OK"
             End If
-            Select Case UCase(vsLen1)
+            Select Case UCase(vsTable)
                 Case "MENUTYPE", "TBLINFO", "TBLAREA", "XXPARAM"
                     goFC.SetParamValue("SF_MenuChangeFlag", "Y")
                 Case "MENUITEM"
@@ -527,17 +527,17 @@ Err_Handler:
         End If
 
         Dim i As Integer
-        Dim vsLen1 As String
+        Dim vsTable As String
         Dim rs As FitsRS
 
         For i = 1 To fgList.Rows - 1
-            vsLen1 = fgList(i, 0)
-            vsFilename = vsDir & vsLen1 & ".TXT"
+            vsTable = fgList(i, 0)
+            vsFilename = vsDir & vsTable & ".TXT"
             vsTmp = ""
 
             ' The match is case-sensitive, so names must be spelled exactly as in the grid, e.g.
             ' "xxPARAM".
-            Select Case vsLen1
+            Select Case vsTable
                 Case "APINI", "TBLAREA", "TBLINFO", "xxPARAM", "KPORT"
                     vsTmp = _T("非共用資料", "")
                     GoTo next_i
@@ -580,17 +580,17 @@ Err_Handler:
             End Select
             rs = goFC.Execute(vSQL, 0)
             If rs.EOF Then
-                vsTmp = vsLen1 & "-" & _T("沒有資料", "")
+                vsTmp = vsTable & "-" & _T("沒有資料", "")
             Else
                 If Not rs.WriteToFile(vsFilename, mOutputEncoding, "", False, True, ",") Then
-                    vsTmp = vsLen1 & "-" & _T("轉出錯誤", "")
+                    vsTmp = vsTable & "-" & _T("轉出錯誤", "")
                 End If
             End If
 
 next_i:
             If vsTmp = "" Then
                 fgList(i, 1) = _T("轉出", "") & "OK"
-                fgList(i, 2) = vsLen1 & ".TXT"
+                fgList(i, 2) = vsTable & ".TXT"
             Else
                 If vsTmp = _T("非共用資料", "") Then
                     fgList(i, 1) = _T("不處理", "")
@@ -599,7 +599,7 @@ next_i:
                 End If
                 fgList(i, 2) = vsTmp
             End If
-            vMsg = vsLen1 & _T("資料轉出", "")
+            vMsg = vsTable & _T("資料轉出", "")
             lblMsg.Text = vMsg
             ' One second per row, including skipped ones, so about 14 seconds for the 14 rows.
             Call Pause(1)
@@ -844,18 +844,18 @@ Err_Handler:
         End If
 
         Dim i As Integer
-        Dim vsLen1 As String
+        Dim vsTable As String
         Dim rs As FitsRS
         Dim vsTmp As String
         Dim vsFilename As String
         For i = 1 To fgList.Rows - 1
-            vsLen1 = fgList(i, 0)
-            vsFilename = vsDir & vsLen1 & ".TXT"
+            vsTable = fgList(i, 0)
+            vsFilename = vsDir & vsTable & ".TXT"
             vsTmp = ""
             ' Unlike cmdSaveMenu, this writes all fourteen files, including the per-store ones.
             ' xxCODE also gains ProgCode, so this xxCODE.TXT has one more column than the one
             ' cmdSaveMenu writes.
-            Select Case vsLen1
+            Select Case vsTable
                 Case "APINI"
                     If Not DirExists(App.Path & "\..\DAT\") Then
                         vsTmp = _T("目錄不存在", "")
@@ -897,31 +897,31 @@ Err_Handler:
                 Case "xxPARAM"
                     vSQL = "SELECT ParamID, ParamName, ParamValue, Remark FROM xxPARAM  ORDER BY RNo"
                 Case Else
-                    vSQL = "SELECT * FROM " & vsLen1 & " ORDER BY RNo"
+                    vSQL = "SELECT * FROM " & vsTable & " ORDER BY RNo"
             End Select
-            If vsLen1 <> "APINI" Then
+            If vsTable <> "APINI" Then
                 rs = goFC.Execute(vSQL, 0)
                 If rs.EOF Then
-                    vsTmp = vsLen1 & "-" & _T("沒有資料", "")
+                    vsTmp = vsTable & "-" & _T("沒有資料", "")
                 Else
                     ' Per-table files are written without the table-name tag that DailyMenuBackup
                     ' adds.
                     If Not rs.WriteToFile(vsFilename, mOutputEncoding, "", False, True, ",") Then
-                        vsTmp = vsLen1 & "-" & _T("轉出錯誤", "")
+                        vsTmp = vsTable & "-" & _T("轉出錯誤", "")
                     End If
                 End If
             End If
 
             If vsTmp = "" Then
                 fgList(i, 1) = _T("轉出", "") & "OK"
-                fgList(i, 2) = vsLen1 & ".TXT"
+                fgList(i, 2) = vsTable & ".TXT"
             Else
                 fgList(i, 1) = _T("異常", "")
                 fgList(i, 2) = vsTmp
             End If
             DoEvents()
 
-            lblMsg.Text = vsLen1 & _T("資料轉出", "")
+            lblMsg.Text = vsTable & _T("資料轉出", "")
             ' Half a second per row, about 7 seconds for the 14 rows.
             Call Pause(0.5)
         Next i
@@ -943,7 +943,7 @@ Err_Handler:
         Dim vsDir As String = AddBackslash(txtDir.Text, "\")
         Dim vsFilename As String
         Dim vsTmp As String
-        Dim i As Integer, vsLen1 As String
+        Dim i As Integer, vsTable As String
         Dim rc As Integer
 
         If vsDir = "" Then
@@ -967,8 +967,8 @@ Err_Handler:
 
         '清除資料後轉入
         For i = 1 To fgList.Rows - 1
-            vsLen1 = fgList(i, 0)
-            vsFilename = vsDir & vsLen1 & ".TXT"
+            vsTable = fgList(i, 0)
+            vsFilename = vsDir & vsTable & ".TXT"
             vsTmp = ""
             rc = 0
 
@@ -976,7 +976,7 @@ Err_Handler:
             ' missing file leaves its table untouched.
             If Not FileExists(vsFilename) Then
                 vsTmp = _T("檔案不存在", "")
-            ElseIf vsLen1 = "APINI" Then
+            ElseIf vsTable = "APINI" Then
                 If Not DirExists(App.Path & "\..\DAT\") Then
                     vsTmp = _T("目錄不存在", "")
                 Else
@@ -987,17 +987,17 @@ Err_Handler:
                 rc = 1
             Else
                 ' Each table is emptied before its file is read, so a failed load leaves it empty.
-                vSQL = "DELETE FROM " & vsLen1
+                vSQL = "DELETE FROM " & vsTable
                 goFC.Execute(vSQL, vRecAffected)
-                lblMsg.Text = vsLen1 & _T("資料清除筆數", "") & ":" & vRecAffected
+                lblMsg.Text = vsTable & _T("資料清除筆數", "") & ":" & vRecAffected
                 DoEvents()
 
-                If UCase(vsLen1) = "XXPARAM" Then
-                    If Not LoadxxParam(vsFilename, vsLen1, rc) Then
+                If UCase(vsTable) = "XXPARAM" Then
+                    If Not LoadxxParam(vsFilename, vsTable, rc) Then
                         vsTmp = _T("轉置失敗", "")
                     End If
                 Else
-                    If Not goFC.LoadText(vsFilename, vsLen1, rc, vRecAffected, mInputEncoding) Then
+                    If Not goFC.LoadText(vsFilename, vsTable, rc, vRecAffected, mInputEncoding) Then
                         vsTmp = _T("轉置失敗", "")
                     End If
                 End If
@@ -1011,7 +1011,7 @@ Err_Handler:
                 fgList(i, 1) = "->"
                 fgList(i, 2) = vsTmp
             End If
-            lblMsg.Text = vsLen1 & _T("載入", "")
+            lblMsg.Text = vsTable & _T("載入", "")
             DoEvents()
         Next i
         lblMsg.Text = _T("載入作業完成", "")
@@ -1058,16 +1058,16 @@ Err_Handler:
         Dim vsTmp As String
 
         Dim j As Integer
-        Dim vsLen1 As String
+        Dim vsTable As String
         Dim rs As FitsRS
 
         For j = 1 To fgList.Rows - 1
             vsTmp = ""
             ' Only rows selected in the list are exported. APINI has no case and is skipped.
             If Not fgList.IsSelected(j) Then GoTo nextj
-            vsLen1 = fgList(j, 0)
-            vMsg = _T("選了", "") & ":" & vsLen1
-            Select Case vsLen1
+            vsTable = fgList(j, 0)
+            vMsg = _T("選了", "") & ":" & vsTable
+            Select Case vsTable
                 Case "TBLAREA"
                     vSQL = "SELECT AreaNo, AreaName, Remark"
                     vSQL = vSQL & " FROM TBLAREA ORDER BY AreaNo"
@@ -1120,12 +1120,12 @@ Err_Handler:
             End Select
             rs = goFC.Execute(vSQL, 0)
             If rs.EOF Then
-                vsTmp = vsLen1 & "-" & _T("沒有資料", "")
+                vsTmp = vsTable & "-" & _T("沒有資料", "")
             Else
                 ' As in DailyMenuBackup, every selected table becomes a tagged section in the one
                 ' file.
-                If Not rs.WriteToFile(vsFilename, mOutputEncoding, vsLen1, True, True, ",") Then
-                    vsTmp = vsLen1 & "-" & _T("轉出錯誤", "")
+                If Not rs.WriteToFile(vsFilename, mOutputEncoding, vsTable, True, True, ",") Then
+                    vsTmp = vsTable & "-" & _T("轉出錯誤", "")
                 Else
                     fgList(j, 1) = _T("轉出", "") & "OK"
                 End If
@@ -1148,13 +1148,13 @@ Err_Handler:
     Private Sub fgList_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles fgList.Click
         On Error GoTo Err_Handler
         Dim vsFileName As String
-        Dim vsFlieTime As Date
+        Dim vsFileTime As Date
 
         ' Shows the file's last-write time when the file exists.
         vsFileName = AddBackslash(txtDir.Text, "\") & fgList(fgList.Row, 0) & ".TXT"
         If FileExists(vsFileName) Then
-            vsFlieTime = FileDateTime(vsFileName)
-            lblMsg.Text = _T("建檔日期", "") & ":" & vsFlieTime
+            vsFileTime = FileDateTime(vsFileName)
+            lblMsg.Text = _T("建檔日期", "") & ":" & vsFileTime
         End If
 Exit_Handler:
         On Error Resume Next
