@@ -101,7 +101,6 @@ Err_Handler:
     Private Sub lblDate_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblDate.DoubleClick
         On Error GoTo Err_Handler
         Dim vsFilename As String = ""
-        Dim vsFilename1 As String = ""
         If FileExists(gLOGFile) Then
             Call OpenTxtFile(gLOGFile)
             Exit Sub
@@ -122,7 +121,6 @@ Err_Handler:
     Private Sub lblMode_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblMode.DoubleClick
         On Error GoTo Err_Handler
         Dim vsFilename As String = ""
-        Dim vsFilename1 As String = ""
         If FileExists(gERRFile) Then
             Call OpenTxtFile(gERRFile)
             Exit Sub
@@ -146,7 +144,6 @@ Err_Handler:
         Dim vsFilename As String
         Dim vsTmp As String
         Dim vsTable As String
-        Dim rsTmp As FitsRS
 
         With fgList
             ' Row 0 is the header. "V" marks a row whose name.TXT exists in the chosen directory,
@@ -192,13 +189,11 @@ Err_Handler:
     ''' Replaces the user ID shown in lblMode with the clock. initForm leaves the timer disabled.
     ''' </summary>
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
-        Dim tVal As String = Format(Now, "HH:mm:ss")
-        lblMode.Text = tVal
+        lblMode.Text = Format(Now, "HH:mm:ss")
     End Sub
 
     Private Sub cmdViewLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         On Error GoTo Err_Handler
-        Dim vsTxnDate As String
 
         Dim lsDir As String
 
@@ -213,7 +208,6 @@ Err_Handler:
 
     Private Sub lblProgID_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblProgID.Click
         On Error GoTo Err_Handler
-        Dim vsPgmDate As String
         Dim vsPgmDateTime As Object
         Dim lsDir As String
         Dim lsPgmName As String
@@ -240,7 +234,6 @@ Err_Handler:
 
     Private Sub cmdLoadMenu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLoadMenu.Click
         On Error GoTo Err_Handler
-        Dim vsMsg As String
 
         lblMsg.Text = ""
         '進行轉檔
@@ -360,7 +353,6 @@ Err_Handler:
         '進行轉檔
         Dim vsDir As String = AddBackslash(txtDir.Text, "\")
         Dim vsFilename As String
-        Dim vsTmp As String
         Dim vsTable As String
         Dim n As Integer '載入筆數
 
@@ -374,7 +366,6 @@ Err_Handler:
             GoTo Exit_Handler
         End If
 
-        Dim rc As Integer
         ' Row 0 is the header, so a row below 1 means no file is selected.
         Dim vRow As Integer = fgList.Row
         If vRow < 1 Then
@@ -383,7 +374,6 @@ Err_Handler:
         End If
         vsTable = fgList(vRow, 0)
         vsFilename = vsDir & vsTable & ".TXT"
-        vsTmp = ""
         If Not FileExists(vsFilename) Then
             lblMsg.Text = _T("找不到要載入的資料檔", "")
             GoTo Exit_Handler
@@ -424,7 +414,6 @@ Err_Handler:
             End If
             goFC.SetParamValue("SF_MenuChangeFlag", "Y")
         Else
-            rc = 0
             If Not goFC.LoadText(vsFilename, vsTable, n, vRecAffected, mInputEncoding) Then
                 fgList(vRow, 1) = _T("寫入失敗", "")
             Else
@@ -1181,8 +1170,6 @@ Err_Handler:
 
     Private Sub lblTitle_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblTitle.Click
         On Error GoTo Err_Handler
-        Dim vsFileName As String = ""
-        Dim vsFileName2 As String = ""
 
 Exit_Handler:
         On Error Resume Next
@@ -1198,8 +1185,6 @@ Err_Handler:
         Dim vsFilename1 As String
         On Error GoTo Err_Handler
         Dim vMsg As String
-        Dim vsFilename As String
-        Dim rs As FitsRS
         Dim ap As FitsFTP
         Dim vsAP7User As String
         Dim vsAP7Pwd As String
@@ -1309,10 +1294,8 @@ Err_Handler:
         Dim ap As FitsFTP
         Dim vsFilename As String
         Dim vMsg As String
-        Dim vsFilename2 As String
 
         vsFilename = ""
-        vsFilename2 = ""
 
         '授權碼判斷
         If gsAP7CID = "" Then
@@ -1376,16 +1359,12 @@ Err_Handler:
         WriteLog(vMsg)
 
         '上傳檔案
-        Dim vsFile As String = ""
-        Dim vsFilename1 As String = ""
-
-        vsFilename1 = vsFilename
         ' The remote name is the local file name without its folder.
-        If Not ap.PutFile(vsFilename1, GetFileName(vsFilename1), vMsg) Then
-            vMsg = _T("雲備份失敗:", "") & vsFilename1
+        If Not ap.PutFile(vsFilename, GetFileName(vsFilename), vMsg) Then
+            vMsg = _T("雲備份失敗:", "") & vsFilename
             WriteLog(vMsg)
         Else
-            vMsg = _T("雲備份OK: ", "") & vsFilename1
+            vMsg = _T("雲備份OK: ", "") & vsFilename
             WriteLog(vMsg)
         End If
         frmMsg.ShowMsg(vMsg, "", False)
