@@ -26,7 +26,7 @@ Public Class FtpServer
     End Sub
 End Class
 
-' J10 and J11 begin behind the licence check: these run the steps after it.
+' The cloud upload and download begin behind the licence check: these run the steps after it.
 Public Class CloudTests
     Implements IClassFixture(Of FtpServer)
     Private ReadOnly mFtp As FtpServer
@@ -43,7 +43,7 @@ Public Class CloudTests
         Return New FitsFTP(gsAP7Host, "FTP_USER", vsPwd, "", "")
     End Function
 
-    ' J10: the DDMenu file made in the work folder and put into the up folder, made when missing.
+    ' cmdDDMenuUpload: the DDMenu file made in the work folder and put into the up folder, made when missing.
     <Fact>
     Sub UploadPutsTheDDMenuFile()
         RunApp(Sub(f)
@@ -61,7 +61,8 @@ Public Class CloudTests
                End Sub)
     End Sub
 
-    ' J11: the file fetched from the up folder into the work folder and loaded into emptied tables.
+    ' cmdDDMenuDownload: the file fetched from the up folder into the work folder and loaded into
+    ' emptied tables.
     <Fact>
     Sub DownloadLoadsTheDDMenuFile()
         RunApp(Sub(f)

@@ -6,7 +6,7 @@ Public Class LoadExportTests
         SaveSetting("AP7", "AP104", "txtDir", Files)
     End Sub
 
-    ' J3: the nine shared tables are emptied and loaded; the per-store rows are left alone. A
+    ' cmdLoadMenu: the nine shared tables are emptied and loaded; the per-store rows are left alone. A
     ' table that fails (here one missing from the database) shows on its row and the rest go on.
     <Fact>
     Sub LoadMenuReplacesTheSharedTables()
@@ -30,7 +30,7 @@ Public Class LoadExportTests
                End Sub)
     End Sub
 
-    ' An open order makes J3 and J9 ask first; No changes nothing.
+    ' An open order makes cmdLoadMenu and cmdEXEC ask first; No changes nothing.
     <Fact>
     Sub OpenOrderAsksAndNoChangesNothing()
         Txt("MENUTYPE", "TypeNo", """09""")
@@ -47,7 +47,7 @@ Public Class LoadExportTests
                End Sub)
     End Sub
 
-    ' J4: the selected file alone, after asking whether to clear; kept rows of xxPARAM are updated
+    ' cmdLoadFile: the selected file alone, after asking whether to clear; kept rows of xxPARAM are updated
     ' in place and OPDATE keeps its value; APINI replaces DAT/AP7.INI.
     <Fact>
     Sub LoadFileLoadsTheSelectedRow()
@@ -87,7 +87,7 @@ Public Class LoadExportTests
                End Sub)
     End Sub
 
-    ' J5: the nine shared tables as NAME.TXT, a header line and each value in double quotes.
+    ' cmdSaveMenu: the nine shared tables as NAME.TXT, a header line and each value in double quotes.
     <Fact>
     Sub SaveMenuWritesTheSharedTables()
         RunApp(Sub(f)
@@ -100,8 +100,8 @@ Public Class LoadExportTests
         Assert.False(File.Exists(Files & "/TBLAREA.TXT"))
     End Sub
 
-    ' J6 and J7: every table as a tagged section of DDMenu_<StoreID>.TXT, and that file loaded
-    ' back into the emptied tables.
+    ' cmdGenDDMenu and cmdLoadDDMenu: every table as a tagged section of DDMenu_<StoreID>.TXT, and
+    ' that file loaded back into the emptied tables.
     <Fact>
     Sub DDMenuExportsAndLoadsBack()
         RunApp(Sub(f)
@@ -124,7 +124,7 @@ Public Class LoadExportTests
                End Sub)
     End Sub
 
-    ' J8 and J9: all fourteen files written, then loaded back over changed tables.
+    ' cmdGenStoreFile and cmdEXEC: all fourteen files written, then loaded back over changed tables.
     <Fact>
     Sub StoreFilesExportAndLoadBack()
         RunApp(Sub(f)

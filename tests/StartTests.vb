@@ -1,7 +1,7 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Class StartTests
-    ' J1: the window lists the 14 files, V for a NAME.TXT in the saved folder and - for one missing.
+    ' The window lists the 14 files, V for a NAME.TXT in the saved folder and - for one missing.
     <Fact>
     Sub StartListsFilesWithTheirState()
         NewDat()

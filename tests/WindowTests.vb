@@ -27,7 +27,7 @@ Public Class WindowTests
         Return ""
     End Function
 
-    ' J2: the chosen folder is shown, saved and checked; a cancelled dialog changes nothing.
+    ' cmdSelectFile: the chosen folder is shown, saved and checked; a cancelled dialog changes nothing.
     <Fact>
     Sub SelectFolderSavesAndChecks()
         Txt("KPORT", "KPort")
@@ -44,7 +44,7 @@ Public Class WindowTests
         Assert.Equal(Files, GetSetting("AP7", "AP104", "txtDir", ""))
     End Sub
 
-    ' J12 and J13: a click shows the selected file's date, a double-click opens it.
+    ' fgList: a click shows the selected file's date, a double-click opens it.
     <Fact>
     Sub RowShowsDateAndOpensFile()
         Txt("MATLIST", "MatNo")
@@ -58,7 +58,8 @@ Public Class WindowTests
         Assert.Equal(Files & "/MATLIST.TXT", OpenedFiles().Trim())
     End Sub
 
-    ' J14: the date opens the log; the user label, with no error file yet, says it is missing.
+    ' lblDate and lblMode: the date opens the log; the user label, with no error file yet, says it
+    ' is missing.
     <Fact>
     Sub LabelsOpenLogOrSayMissing()
         RunApp(Sub(f)
@@ -69,7 +70,7 @@ Public Class WindowTests
         Assert.Equal(gLOGFile.Replace("\", "/"), OpenedFiles().Trim())
     End Sub
 
-    ' J15: the program id's tooltip becomes the program file's time.
+    ' lblProgID: the program id's tooltip becomes the program file's time.
     <Fact>
     Sub ProgramIdShowsFileTime()
         RunApp(Sub(f)
@@ -81,7 +82,7 @@ Public Class WindowTests
                End Sub)
     End Sub
 
-    ' J16 and the start as a user runs it: the program opens its window, and 結束 ends it.
+    ' The start as a user runs it: the program opens its window, and 結束 ends it.
     <Fact>
     Sub ExitEndsTheProgram()
         Dim p As Process = Process.Start("mono", App.Path & "/AP104.exe")
